@@ -10,6 +10,8 @@ Public Class PluginHost
     Public Refreshed As Integer
     ''' <summary>The text of every message box shown during the last run.</summary>
     Public ReadOnly Messages As New List(Of String)
+    ''' <summary>The lines that the progress window showed in the last run.</summary>
+    Public ProgressLines As List(Of String)
 
     Public Sub New()
         Dim folder = IO.Path.Combine(IO.Path.GetTempPath(), "aitextras-" & Guid.NewGuid.ToString("N"))
@@ -38,7 +40,7 @@ Public Class PluginHost
     End Property
 
     ''' <summary>
-    ''' Clicks the entry's handler. The dialog, once open, is handed to fill; message boxes are
+    ''' Clicks the entry's handler. Each dialog and About box, once open, is handed to fill; message boxes are
     ''' answered in turn from answers, then with "OK".
     ''' </summary>
     Public Sub Run(entry As String, ids As Integer(), Optional fill As Action(Of Form) = Nothing, Optional answers As String() = Nothing, Optional user As String = "admin", Optional password As String = "admin")
@@ -46,6 +48,7 @@ Public Class PluginHost
                          Proxy.ContextMenuItems.Single(Function(m) m.PluginName = entry).OnClick)
         Dim pending As New Queue(Of String)(If(answers, {}))
         Dim filled As New HashSet(Of Form)
+        Dim failure As Exception = Nothing
         Messages.Clear()
         Dim timer As New Timer With {.Interval = 100}
         AddHandler timer.Tick, Sub()
@@ -55,9 +58,16 @@ Public Class PluginHost
                                            Messages.Add(f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f))
                                            Dim answer = If(pending.Count > 0, pending.Dequeue(), "OK")
                                            Click(f.Controls.OfType(Of Button).First(Function(b) b.Text = answer))
-                                       ElseIf (TypeOf f Is frmVarBulkCreate OrElse TypeOf f Is frmVarBulkUpdate) AndAlso filled.Add(f) Then
+                                       ElseIf (TypeOf f Is frmVarBulkCreate OrElse TypeOf f Is frmVarBulkUpdate OrElse TypeOf f Is frmAbout) AndAlso filled.Add(f) Then
                                            Dim thisForm = f
-                                           f.BeginInvoke(Sub() fill(thisForm))
+                                           f.BeginInvoke(Sub()
+                                                             Try
+                                                                 fill(thisForm)
+                                                             Catch ex As Exception
+                                                                 failure = ex
+                                                                 thisForm.Close()
+                                                             End Try
+                                                         End Sub)
                                        End If
                                    Next
                                End Sub
@@ -66,13 +76,26 @@ Public Class PluginHost
             handler(Nothing, New AuthoritEventArgs With {.Username = user, .Password = password, .LibraryPath = LibraryPath, .SelectedObjectIDs = ids.ToList()})
         Finally
             timer.Stop()
-            If General.ProgressForm IsNot Nothing Then General.ProgressForm.Dispose()
+            If General.ProgressForm IsNot Nothing Then
+                ProgressLines = General.ProgressForm.lstLog.Items.Cast(Of String).ToList()
+                General.ProgressForm.Dispose()
+            End If
         End Try
+        If failure IsNot Nothing Then Throw New Exception("fill failed", failure)
     End Sub
 
     ''' <summary>Clicks after the timer's tick has returned, so that a modal window it opens runs on.</summary>
     Public Shared Sub Click(button As Button)
         button.BeginInvoke(Sub() button.PerformClick())
+    End Sub
+
+    '''<summary>Picks the variable and value in either dialog and clicks its add button.</summary>
+    Public Shared Sub AddAction(dialog As Form, variable As String, value As String)
+        Dim criteria = CType(dialog.Controls.Find("cmbCriteria", True)(0), ComboBox)
+        criteria.SelectedIndex = criteria.FindStringExact(variable)
+        Dim values = CType(dialog.Controls.Find("cmbCriteriaValue", True)(0), ComboBox)
+        values.SelectedIndex = values.FindStringExact(value)
+        CType(dialog.Controls.Find("btnAddAction", True)(0), Button).PerformClick()
     End Sub
 
 End Class
