@@ -57,7 +57,12 @@ Public Class PluginHost
                                            filled.Add(f)
                                            Messages.Add(f.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f))
                                            Dim answer = If(pending.Count > 0, pending.Dequeue(), "OK")
-                                           Click(f.Controls.OfType(Of Button).First(Function(b) b.Text = answer))
+                                           Dim button = f.Controls.OfType(Of Button).FirstOrDefault(Function(b) b.Text = answer)
+                                           If button Is Nothing Then
+                                               failure = New Exception("No button " & answer & " on: " & Messages.Last)
+                                               button = f.Controls.OfType(Of Button).First()
+                                           End If
+                                           Click(button)
                                        ElseIf (TypeOf f Is frmVarBulkCreate OrElse TypeOf f Is frmVarBulkUpdate OrElse TypeOf f Is frmAbout) AndAlso filled.Add(f) Then
                                            Dim thisForm = f
                                            f.BeginInvoke(Sub()
@@ -81,7 +86,7 @@ Public Class PluginHost
                 General.ProgressForm.Dispose()
             End If
         End Try
-        If failure IsNot Nothing Then Throw New Exception("fill failed", failure)
+        If failure IsNot Nothing Then Throw New Exception("The run failed.", failure)
     End Sub
 
     ''' <summary>Clicks after the timer's tick has returned, so that a modal window it opens runs on.</summary>
