@@ -11,7 +11,7 @@ Module sysvars
         My.Settings.DefAction = ""
         My.Settings.DefInsertTopicID = ""
         My.Settings.DefReleaseStatesIndex = 0
-        My.Settings.DefStyleForParaIndex = ""
+        My.Settings.DefStyleForParaIndex = 0
         My.Settings.DefTopicEmbed = False
         My.Settings.DefVariableToAssignIndex = 0
         My.Settings.DefVariableValueToAssignIndex = 0
