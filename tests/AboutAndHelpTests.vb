@@ -1,6 +1,6 @@
 Public Class AboutAndHelpTests
 
-    '''<summary>The update entry asks to accept its warning first.</summary>
+    ''' <summary>The update entry asks to accept its warning first.</summary>
     Private Shared Function Warning(entry As String) As String()
         Return If(entry = "Bulk Create", {}, {"Yes"})
     End Function

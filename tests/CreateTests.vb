@@ -1,9 +1,5 @@
 Public Class CreateTests
 
-    Private Shared Function Criteria(o As XElement) As String
-        Return String.Join(";", o.<criteria>.<criterion>.Select(Function(c) c.@variable & "=" & c.Value))
-    End Function
-
     Private Shared Function Variants(host As PluginHost, primary As Integer) As List(Of XElement)
         Return host.Library.<objects>.<object>.Where(Function(o) o.@variantParent = CStr(primary)).ToList()
     End Function
@@ -29,12 +25,12 @@ Public Class CreateTests
 
         Dim made = Variants(host, 101).Single()
         Assert.Equal("-1", host.Obj(101).@variantParent)
-        Assert.Equal("1=Beginner", Criteria(made))
+        Assert.Equal("1=Beginner", PluginHost.Criteria(made))
         Assert.Equal("2", made.@releaseState)
         Assert.Equal("<Text><p id=""3""><tref id=""102"" /></p><p id=""1"">Run the installer.</p><p id=""1"">Restart when asked.</p></Text>",
                      made.<Text>.Single().ToString(SaveOptions.DisableFormatting))
         ' 104's primary 103 has just got a Beginner variant, so 104 is skipped; 106 is a publishing profile.
-        Assert.Equal({"1=Expert", "2=|Windows|Linux|", "1=Beginner"}, Variants(host, 103).Select(AddressOf Criteria))
+        Assert.Equal({"1=Expert", "2=|Windows|Linux|", "1=Beginner"}, Variants(host, 103).Select(AddressOf PluginHost.Criteria))
         Assert.Contains("WARNING: Variant already exists for this criteria for Object code 104", host.Log)
         Assert.Contains("Cannot create variant for Publishing Profile Object: 106", host.Log)
         Assert.Equal(9, host.Library.<objects>.<object>.Count)

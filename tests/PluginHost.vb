@@ -33,6 +33,11 @@ Public Class PluginHost
         Return Library.<objects>.<object>.Single(Function(o) o.@id = CStr(id))
     End Function
 
+    ''' <summary>An object's criteria as "variable=value;...".</summary>
+    Public Shared Function Criteria(o As XElement) As String
+        Return String.Join(";", o.<criteria>.<criterion>.Select(Function(c) c.@variable & "=" & c.Value))
+    End Function
+
     Public ReadOnly Property Log As String
         Get
             Return IO.File.ReadAllText(IO.Path.Combine(IO.Path.GetDirectoryName(LibraryPath), "aitextrapi_variants.log"))
@@ -40,8 +45,8 @@ Public Class PluginHost
     End Property
 
     ''' <summary>
-    ''' Clicks the entry's handler. Each dialog and About box, once open, is handed to fill; message boxes are
-    ''' answered in turn from answers, then with "OK".
+    ''' Clicks the entry's handler. Each dialog and About box, once open, is handed to fill; message
+    ''' boxes are answered in turn from answers, then with "OK".
     ''' </summary>
     Public Sub Run(entry As String, ids As Integer(), Optional fill As Action(Of Form) = Nothing, Optional answers As String() = Nothing, Optional user As String = "admin", Optional password As String = "admin")
         Dim handler = If(Proxy.ToolbarButtons.FirstOrDefault(Function(b) b.TargetButtonName = entry)?.OnClick,
@@ -94,7 +99,7 @@ Public Class PluginHost
         button.BeginInvoke(Sub() button.PerformClick())
     End Sub
 
-    '''<summary>Picks the variable and value in either dialog and clicks its add button.</summary>
+    ''' <summary>Picks the variable and value in either dialog and clicks its add button.</summary>
     Public Shared Sub AddAction(dialog As Form, variable As String, value As String)
         Dim criteria = CType(dialog.Controls.Find("cmbCriteria", True)(0), ComboBox)
         criteria.SelectedIndex = criteria.FindStringExact(variable)

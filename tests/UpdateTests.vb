@@ -2,10 +2,6 @@ Public Class UpdateTests
 
     Private Const ENTRY = "Bulk Variant Criteria Update..."
 
-    Private Shared Function Criteria(o As XElement) As String
-        Return String.Join(";", o.<criteria>.<criterion>.Select(Function(c) c.@variable & "=" & c.Value))
-    End Function
-
     ''' <summary>Adds each "Action:Variable:Value" of actions in the update dialog, then clicks Go.</summary>
     Private Shared Function Fill(actions As String) As Action(Of Form)
         Return Sub(f)
@@ -26,7 +22,7 @@ Public Class UpdateTests
         host.Run(ENTRY, {101, 103, 104, 107}, Fill("Remove:Audience:Expert;Add:Platform:Mac"), {"Yes"})
 
         Assert.Equal("103", host.Obj(104).@variantParent)
-        Assert.Equal("2=Mac", Criteria(host.Obj(104)))
+        Assert.Equal("2=Mac", PluginHost.Criteria(host.Obj(104)))
         For Each unchanged In {101, 103, 107}
             Assert.Equal(before.<objects>.<object>.Single(Function(o) o.@id = CStr(unchanged)).ToString, host.Obj(unchanged).ToString)
         Next
@@ -66,7 +62,7 @@ Public Class UpdateTests
 
         host.Run(ENTRY, {id}, Fill(actions), {"Yes"})
         Assert.Equal(parent, host.Obj(id).@variantParent)
-        Assert.Equal(criteriaAfter, Criteria(host.Obj(id)))
+        Assert.Equal(criteriaAfter, PluginHost.Criteria(host.Obj(id)))
         Assert.Contains(logged, host.Log)
     End Sub
 
