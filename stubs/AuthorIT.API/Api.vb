@@ -95,7 +95,7 @@ Namespace API.Services
     Public Class Authentication
         Inherits Service
         ''' <summary>How long a session lasts from login or renewal.</summary>
-        Public Shared SessionMinutes As Double = 30
+        Private Const SESSION_MINUTES = 30
 
         Public Sub New(Context As ApplicationContext)
             MyBase.New(Context)
@@ -115,12 +115,12 @@ Namespace API.Services
             If user Is Nothing OrElse user.@password <> Password Then Return New LoginResponse With {.Result = 1, .Message = "Invalid user name or password"}
             Context.Document = doc
             Context.LibraryPath = config.Path
-            Context.SessionExpires = Now.AddMinutes(SessionMinutes)
+            Context.SessionExpires = Now.AddMinutes(SESSION_MINUTES)
             Return New LoginResponse With {.Result = 0, .Message = "OK"}
         End Function
 
         Public Sub RenewSession()
-            If Root IsNot Nothing Then Context.SessionExpires = Now.AddMinutes(SessionMinutes)
+            If Root IsNot Nothing Then Context.SessionExpires = Now.AddMinutes(SESSION_MINUTES)
         End Sub
 
         Public Sub Logout()
