@@ -222,7 +222,7 @@ Namespace API.Services
         ''' <summary>Copies the object (or, for a variant, its primary) as a new variant of that primary.</summary>
         Public Function CreateVariant(ObjectId As Integer, Assignments As List(Of VariableAssignment)) As ObjectBrief
             Dim source = GetObject(ObjectId)
-            Dim parentId = CInt(If(source.@variantParent, "0"))
+            Dim parentId = Brief(source).VariantParentId
             Dim primary = If(parentId > 0, GetObject(parentId), source)
             If CheckVariantExists(CInt(primary.@id), Assignments) Then Throw New InvalidOperationException("A variant with these criteria exists.")
             Dim NewVariant = New XElement(primary)
@@ -250,7 +250,7 @@ Namespace API.Services
 
         Public Sub ConvertObjectToVariant(ObjectId As Integer, PrimaryObjectId As Integer, Assignments As List(Of VariableAssignment))
             Dim o = GetObject(ObjectId)
-            If o.@variantParent <> "0" Then Throw New InvalidOperationException("Object " & ObjectId & " is already a variant.")
+            If Brief(o).VariantParentId <> 0 Then Throw New InvalidOperationException("Object " & ObjectId & " is already a variant.")
             GetObject(PrimaryObjectId).@variantParent = "-1"
             o.@variantParent = PrimaryObjectId
             SetCriteria(o, Assignments)
