@@ -94,11 +94,8 @@ Public Class frmVarBulkCreate
                 .Save()
 
             End With
+            Me.DialogResult = System.Windows.Forms.DialogResult.OK
 
-        Else
-            ' btnOK has DialogResult OK, so without this reset the dialog would close even when
-            ' validation fails or the user answers No.
-            Me.DialogResult = System.Windows.Forms.DialogResult.None
         End If
 
     End Sub

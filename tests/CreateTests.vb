@@ -92,30 +92,47 @@ Public Class CreateTests
     Public Sub Dialog_ChecksCriteriaAndAsksBeforeGoing()
         Dim host As New PluginHost
         Dim listed As String = Nothing
+        Dim openAfterRefusal As New List(Of Boolean)
+        ' A refused Go would close the dialog only once its message loop runs again, so each check
+        ' and the step after it wait for a later timer tick.
+        Dim later = Sub(thenDo As Action)
+                        Dim timer As New Timer With {.Interval = 300}
+                        AddHandler timer.Tick, Sub()
+                                                   timer.Dispose()
+                                                   thenDo()
+                                               End Sub
+                        timer.Start()
+                    End Sub
         host.Run("Bulk Create", {101}, Sub(f)
                                             Dim dialog = CType(f, frmVarBulkCreate)
                                             listed = String.Join("|", dialog.LibraryVariablesExlFileObjectsList.Values) & ";" & dialog.cmbStyleForPara.Items.Count & ";" & dialog.cmbReleaseStates.Text
                                             dialog.btnOK.PerformClick()
-                                            Assert.True(dialog.Visible)
-                                            PluginHost.AddAction(dialog, "Audience", "Beginner")
-                                            PluginHost.AddAction(dialog, "Audience", "Beginner")
-                                            PluginHost.AddAction(dialog, "Audience", "Expert")
-                                            PluginHost.AddAction(dialog, "Platform", "Mac")
-                                            Assert.Equal(2, dialog.lstActions.Items.Count)
-                                            dialog.lstActions.Items(1).Selected = True
-                                            dialog.btnRemoveAction.PerformClick()
-                                            Assert.Equal({"Audience"}, dialog.lstActions.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
-                                            dialog.btnOK.PerformClick()
-                                            Assert.True(dialog.Visible)
-                                            dialog.btnCancel.PerformClick()
-                                        End Sub, {"OK", "OK", "OK", "No"})
+                                            later(Sub()
+                                                      openAfterRefusal.Add(dialog.Visible)
+                                                      If Not dialog.Visible Then Return
+                                                      PluginHost.AddAction(dialog, "Audience", "Beginner")
+                                                      PluginHost.AddAction(dialog, "Audience", "Beginner")
+                                                      PluginHost.AddAction(dialog, "Audience", "Expert")
+                                                      PluginHost.AddAction(dialog, "Platform", "Mac")
+                                                      dialog.lstActions.Items(1).Selected = True
+                                                      dialog.btnRemoveAction.PerformClick()
+                                                      dialog.btnOK.PerformClick()
+                                                      later(Sub()
+                                                                openAfterRefusal.Add(dialog.Visible)
+                                                                If dialog.Visible Then dialog.btnOK.PerformClick()
+                                                            End Sub)
+                                                  End Sub)
+                                        End Sub, {"OK", "OK", "OK", "No", "Yes"})
         Assert.Equal("Audience|Platform;4;(none)", listed)
-        Assert.Equal(5, host.Messages.Count)
+        Assert.Equal({True, True}, openAfterRefusal)
+        Assert.Equal(6, host.Messages.Count)
         Assert.StartsWith("You must specify at least one Variant Criteria.", host.Messages(0))
         Assert.StartsWith("You have already this critieria value", host.Messages(1))
         Assert.StartsWith("You already have a criteria value selected", host.Messages(2))
         Assert.StartsWith("Create variants for all selected objects?", host.Messages(3))
-        Assert.Empty(Variants(host, 101))
+        Assert.StartsWith("Bulk Variant Create is finished.", host.Messages(5))
+        ' Only the first Audience value was kept, and Platform was removed again.
+        Assert.Equal("1=Beginner", PluginHost.Criteria(Variants(host, 101).Single()))
     End Sub
 
 End Class
