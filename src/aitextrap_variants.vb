@@ -926,13 +926,16 @@ Public Class aitextrap_variants
 
         Dim RemoveValueClean As String = Trim(Replace(RemoveValue, Chr(160), ""))
 
-        ' Removes every occurrence of the value, then collapses the doubled separator. For
-        ' example, "|A|B|" minus A gives "||B|" and then "|B|".
-        RemoveFromAssignmentString = Replace(ExistingValue, RemoveValueClean, "")
+        ' Removes the value only where it stands whole, as the bare single value or between
+        ' separators, then collapses the doubled separator. For example, "|A|AB|" minus A gives
+        ' "||AB|" and then "|AB|".
+        RemoveFromAssignmentString = If(ExistingValue = RemoveValueClean, "", Replace(ExistingValue, "|" & RemoveValueClean & "|", "||"))
 
         'Format of AssignmentString is |value1|value2...|
         'Clean up string by replacing || with |
         RemoveFromAssignmentString = Replace(RemoveFromAssignmentString, "||", "|")
+        ' Removing the last value leaves a lone separator, which means no value.
+        If RemoveFromAssignmentString = "|" Then RemoveFromAssignmentString = ""
 
     End Function
 

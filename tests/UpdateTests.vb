@@ -46,6 +46,8 @@ Public Class UpdateTests
         Assert.Equal("|A|B|", plugin.AddToAssignmentString("A", "B"))
         Assert.Equal("|A|", plugin.AddToAssignmentString("|A|", "a"))
         Assert.Equal("|B|", plugin.RemoveFromAssignmentString("|A|B|", "A"))
+        Assert.Equal("|Windows Server|", plugin.RemoveFromAssignmentString("|Windows|Windows Server|", "Windows"))
+        Assert.Equal("", plugin.RemoveFromAssignmentString("|Linux|", "Linux"))
     End Sub
 
     ''' <summary>The primary 103 is given the criterion 1=Beginner first, so that it has one to lose.</summary>
