@@ -47,10 +47,10 @@ Public Class frmVarBulkCreate
         Call SetFormElements()
 
         ' Setting this index raises SelectedIndexChanged, which rebinds cmbCriteriaValue to that
-        ' variable's values, so the value index must be restored after it. Each stored index must
-        ' still fit the current list, or the assignment throws.
-        cmbCriteria.SelectedIndex = My.Settings.DefVariableToAssignIndex
-        cmbCriteriaValue.SelectedIndex = My.Settings.DefVariableValueToAssignIndex
+        ' variable's values, so the value index must be restored after it. A stored index that no
+        ' longer fits the current list is skipped, as the assignment would throw.
+        If My.Settings.DefVariableToAssignIndex < cmbCriteria.Items.Count Then cmbCriteria.SelectedIndex = My.Settings.DefVariableToAssignIndex
+        If My.Settings.DefVariableValueToAssignIndex < cmbCriteriaValue.Items.Count Then cmbCriteriaValue.SelectedIndex = My.Settings.DefVariableValueToAssignIndex
 
         txtInsertTopicID.Text = My.Settings.DefInsertTopicID
         If My.Settings.DefTopicEmbed = True Then
@@ -61,8 +61,8 @@ Public Class frmVarBulkCreate
             rdoTopicInsert.Checked = True
         End If
 
-        cmbStyleForPara.SelectedIndex = My.Settings.DefStyleForParaIndex
-        cmbReleaseStates.SelectedIndex = My.Settings.DefReleaseStatesIndex
+        If My.Settings.DefStyleForParaIndex < cmbStyleForPara.Items.Count Then cmbStyleForPara.SelectedIndex = My.Settings.DefStyleForParaIndex
+        If My.Settings.DefReleaseStatesIndex < cmbReleaseStates.Items.Count Then cmbReleaseStates.SelectedIndex = My.Settings.DefReleaseStatesIndex
 
     End Sub
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click

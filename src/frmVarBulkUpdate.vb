@@ -37,9 +37,9 @@ Public Class frmVarBulkUpdate
             rdoRemoveVars.Checked = True
         End If
         SetFormElements()
-        cmbCriteria.SelectedIndex = My.Settings.DefVariableToAssignIndex
-        ' The saved value index is applied only when the value list is shown.
-        If cmbCriteriaValue.Visible Then
+        ' A saved index that no longer fits the current list is skipped, as the assignment would throw.
+        If My.Settings.DefVariableToAssignIndex < cmbCriteria.Items.Count Then cmbCriteria.SelectedIndex = My.Settings.DefVariableToAssignIndex
+        If My.Settings.DefVariableValueToAssignIndex < cmbCriteriaValue.Items.Count Then
             cmbCriteriaValue.SelectedIndex = My.Settings.DefVariableValueToAssignIndex
         End If
 

@@ -56,6 +56,19 @@ Public Class CreateTests
         Assert.Equal(expected, Variants(host, 101).Single().<Text>.Single().ToString(SaveOptions.DisableFormatting))
     End Sub
 
+    ''' <summary>The release state was saved in a library that has three; this one has one.</summary>
+    <Fact>
+    Public Sub SavedChoicesOutsideTheLists_AreSkipped()
+        Dim host As New PluginHost
+        Dim library = host.Library
+        library.<releaseStates>.<state>.Where(Function(s) s.@id <> "1").Remove()
+        library.Save(host.LibraryPath)
+        aitextraspi_variants.My.MySettings.Default.DefReleaseStatesIndex = 3
+
+        host.Run("Bulk Create", {101}, Fill("", False, ""), {"Yes"})
+        Assert.Equal("1=Beginner", PluginHost.Criteria(Variants(host, 101).Single()))
+    End Sub
+
     <Theory>
     <InlineData("999")>
     <InlineData("106")>

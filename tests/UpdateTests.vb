@@ -68,6 +68,20 @@ Public Class UpdateTests
         Assert.Contains(logged, host.Log)
     End Sub
 
+    ''' <summary>The choices were saved in a library that has the Platform variable; this one has not.</summary>
+    <Fact>
+    Public Sub SavedChoicesOutsideTheLists_AreSkipped()
+        Dim host As New PluginHost
+        Dim library = host.Library
+        library.<variables>.<variable>.Where(Function(v) v.@name = "Platform").Remove()
+        library.Save(host.LibraryPath)
+        aitextraspi_variants.My.MySettings.Default.DefVariableToAssignIndex = 1
+        aitextraspi_variants.My.MySettings.Default.DefVariableValueToAssignIndex = 2
+
+        host.Run(ENTRY, {104}, Fill("Remove:Audience:Expert"), {"Yes"})
+        Assert.Equal("0", host.Obj(104).@variantParent)
+    End Sub
+
     <Theory>
     <InlineData("writer", "OK", "ERROR: This plug-in can only be run by users who are a member of the (admin) Author-it User Group.")>
     <InlineData("admin", "No", "You cannot use this plug-in without accepting the previous warning.")>
