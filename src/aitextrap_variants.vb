@@ -778,7 +778,8 @@ Public Class aitextrap_variants
 
         Try
 
-            Topics.GetTopicXML(topicService.GetTopicTextXml(ContainerTopicObject.ObjectId), TopicText1)
+            ' Without the container's text the save would overwrite it, so the variant is left as it is.
+            If Not Topics.GetTopicXML(topicService.GetTopicTextXml(ContainerTopicObject.ObjectId), TopicText1) Then Return False
 
             Logs.WriteLogDebug(3, "Container Topic XML: " & TopicText1)
 
