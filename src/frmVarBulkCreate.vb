@@ -139,6 +139,7 @@ Public Class frmVarBulkCreate
     Private Sub btnAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAbout.Click
         Dim about As frmAbout = New frmAbout
         about.ShowDialog()
+        about.Dispose()
     End Sub
     Private Sub rdoRemoveVars_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
 

@@ -89,6 +89,7 @@ Public Class frmVarBulkUpdate
     Private Sub btnAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAbout.Click
         Dim SurveyForm As New frmAbout()
         SurveyForm.ShowDialog()
+        SurveyForm.Dispose()
 
     End Sub
 
