@@ -12,7 +12,7 @@ Public Class frmVarBulkCreate
     Public FormParaStyles As Dictionary(Of Integer, String)
     Public FormCharStyles As Dictionary(Of Integer, String)
     Public ReleaseStates As Dictionary(Of Integer, String)
-    Private Sub frmStylesReplace_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmVarBulkCreate_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         'Added for Save Multiple Actions and Conditions Form
         FormVariantActions = New Dictionary(Of String, VariantAction)
@@ -153,7 +153,7 @@ Public Class frmVarBulkCreate
 
 
     End Sub
-    Private Sub cmbVariableToAdd_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbCriteria.SelectedIndexChanged
+    Private Sub cmbCriteria_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbCriteria.SelectedIndexChanged
         Dim intKey As Integer = cmbCriteria.SelectedItem.key
         Dim currVariable As AuthorIT.API.Dto.Variable
         If Me.LibraryVariables.ContainsKey(intKey) Then

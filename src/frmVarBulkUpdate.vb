@@ -8,7 +8,7 @@ Public Class frmVarBulkUpdate
     Private ActionCount As Integer
 
 
-    Private Sub frmStylesReplace_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmVarBulkUpdate_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The action list starts empty on each load.
         FormVariantActions = New Dictionary(Of String, VariantAction)
         With lstActions
@@ -87,9 +87,9 @@ Public Class frmVarBulkUpdate
     End Sub
 
     Private Sub btnAbout_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAbout.Click
-        Dim SurveyForm As New frmAbout()
-        SurveyForm.ShowDialog()
-        SurveyForm.Dispose()
+        Dim about As New frmAbout()
+        about.ShowDialog()
+        about.Dispose()
 
     End Sub
 
@@ -101,7 +101,7 @@ Public Class frmVarBulkUpdate
         SetFormElements()
     End Sub
 
-    Private Sub cmbVariableToAdd_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbCriteria.SelectedIndexChanged
+    Private Sub cmbCriteria_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbCriteria.SelectedIndexChanged
         Dim VariableID As Integer = cmbCriteria.SelectedItem.key
         If LibraryVariables.ContainsKey(VariableID) Then
             Dim TempVar As AuthorIT.API.Dto.Variable = LibraryVariables.Item(VariableID)
