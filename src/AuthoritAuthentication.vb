@@ -7,7 +7,7 @@ Public Class AuthoritAuthentication
     ''' </summary>
     Private Const RENEW_MINUTES = 5
 
-    Public Sub ReAuthenitcateIfNessary(ByRef AuthenticationService As Authentication)
+    Public Sub ReAuthenticateIfNecessary(ByRef AuthenticationService As Authentication)
         If AuthenticationService.SessionExpires < Now.AddMinutes(RENEW_MINUTES) Then
             Logs.WriteLogDebug(3, "Renewing session...")
             AuthenticationService.RenewSession()

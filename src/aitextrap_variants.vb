@@ -15,7 +15,7 @@ Public Class aitextrap_variants
     ''' Replaced by a new service instance at the start of each run. Logout in Finally acts on the
     ''' current run's instance.
     ''' </summary>
-    Public _GLOBAL_AutenticationService As Authentication
+    Public _GLOBAL_AuthenticationService As Authentication
 
     Public ApplicationLicence As Licence
     ''' <summary>
@@ -93,7 +93,7 @@ Public Class aitextrap_variants
         Dim Aitlibraries As New AuthorIT.API.Configuration.LibraryConfigurationList(CommonAuthorITProcs.CreateLibraryConfig(LibraryAlias, e))
         Dim AitContext As New AuthorIT.API.ApplicationContext(Aitlibraries)
 
-        _GLOBAL_AutenticationService = AitContext.GetServiceInstance(Of Authentication)()
+        _GLOBAL_AuthenticationService = AitContext.GetServiceInstance(Of Authentication)()
 
         Dim MyAitAuthentication As AuthoritAuthentication
         Dim login As LoginResponse
@@ -120,7 +120,7 @@ Public Class aitextrap_variants
             ' An empty setting keeps the current debug level.
             If My.Settings.DebugLevel <> "" Then Logs.DEBUG_LEVEL = My.Settings.DebugLevel
 
-            login = _GLOBAL_AutenticationService.Login(LibraryAlias, e.Username, e.Password)
+            login = _GLOBAL_AuthenticationService.Login(LibraryAlias, e.Username, e.Password)
             If login.Result <> 0 Then
                 MsgBox("Cannot connect: " & login.ToString, vbExclamation + vbOKOnly, "Plugin Error")
                 Exit Sub
@@ -354,7 +354,7 @@ Public Class aitextrap_variants
                         intItemsProcessed = intItemsProcessed + 1
 
                         'Does Session need to be refreshed?
-                        MyAitAuthentication.ReAuthenitcateIfNessary(_GLOBAL_AutenticationService)
+                        MyAitAuthentication.ReAuthenticateIfNecessary(_GLOBAL_AuthenticationService)
 
                     Next
                     Logs.WriteLogDebug(1, intItemsProcessed & " objects processed.")
@@ -380,7 +380,7 @@ Public Class aitextrap_variants
         Finally
             ' Finally also runs on every Exit Sub inside the Try, so each early return still logs
             ' out.
-            _GLOBAL_AutenticationService.Logout()
+            _GLOBAL_AuthenticationService.Logout()
 
         End Try
     End Sub
@@ -389,13 +389,13 @@ Public Class aitextrap_variants
     ''' NewVariant is only replaced on success. The caller reuses one instance across the loop, so
     ''' it reads NewVariant only when this returns True.
     ''' </summary>
-    Private Function CreateVariantObject(ByRef variableService As Services.Variable, ByRef ParentObject As ObjectBrief, ByRef VariantCriteriaAssignemnts As List(Of VariableAssignment), ByRef NewVariant As ObjectBrief) As Boolean
+    Private Function CreateVariantObject(ByRef variableService As Services.Variable, ByRef ParentObject As ObjectBrief, ByRef VariantCriteriaAssignments As List(Of VariableAssignment), ByRef NewVariant As ObjectBrief) As Boolean
 
         'Create the variant object
 
         Try
 
-            NewVariant = variableService.CreateVariant(ParentObject.ObjectId, VariantCriteriaAssignemnts)
+            NewVariant = variableService.CreateVariant(ParentObject.ObjectId, VariantCriteriaAssignments)
 
             Return True
 
@@ -413,7 +413,7 @@ Public Class aitextrap_variants
         Dim Aitlibraries As New AuthorIT.API.Configuration.LibraryConfigurationList(CommonAuthorITProcs.CreateLibraryConfig(LibraryAlias, e))
         Dim AitContext As New AuthorIT.API.ApplicationContext(Aitlibraries)
 
-        _GLOBAL_AutenticationService = AitContext.GetServiceInstance(Of Authentication)()
+        _GLOBAL_AuthenticationService = AitContext.GetServiceInstance(Of Authentication)()
 
         Dim MyAitAuthentication As AuthoritAuthentication
         Dim login As LoginResponse
@@ -436,7 +436,7 @@ Public Class aitextrap_variants
 
             If My.Settings.DebugLevel <> "" Then Logs.DEBUG_LEVEL = My.Settings.DebugLevel
 
-            login = _GLOBAL_AutenticationService.Login(LibraryAlias, e.Username, e.Password)
+            login = _GLOBAL_AuthenticationService.Login(LibraryAlias, e.Username, e.Password)
             If login.Result <> 0 Then
                 MsgBox("Cannot connect: " & login.ToString, vbExclamation + vbOKOnly, "Plugin Error")
                 Exit Sub
@@ -676,7 +676,7 @@ Public Class aitextrap_variants
                     intItemsProcessed = intItemsProcessed + 1
 
                     'Does Session need to be refreshed?
-                    MyAitAuthentication.ReAuthenitcateIfNessary(_GLOBAL_AutenticationService)
+                    MyAitAuthentication.ReAuthenticateIfNecessary(_GLOBAL_AuthenticationService)
 
                 Next
             Else
@@ -699,7 +699,7 @@ Public Class aitextrap_variants
             MsgBox("Plugin error: " & Exp.Message, vbExclamation + vbOKOnly, APP_NAME)
 
         Finally
-            _GLOBAL_AutenticationService.Logout()
+            _GLOBAL_AuthenticationService.Logout()
 
         End Try
     End Sub
