@@ -616,8 +616,8 @@ Public Class aitextrap_variants
                     If ObjectCriteria.Count <= 0 Then
                         Logs.WriteLogDebug(1, "        No critieria - will be converted to normal object.")
                     Else
-                        For Each ThisVariant As Integer In ObjectCriteria.Keys
-                            Logs.WriteLogDebug(1, "        Variant Variable: " & CStr(ThisVariant) & "; Variant Criteria: " & ObjectCriteria(ThisVariant))
+                        For Each ThisVariableID As Integer In ObjectCriteria.Keys
+                            Logs.WriteLogDebug(1, "        Variant Variable: " & CStr(ThisVariableID) & "; Variant Criteria: " & ObjectCriteria(ThisVariableID))
                         Next
 
                     End If
@@ -644,9 +644,9 @@ Public Class aitextrap_variants
                         If PrimaryObjectID < 0 And HasNoCriteria(ObjectCriteria) = True Then
                             Logs.WriteLogDebug(3, "        Removing existing variant criteria from primary object...")
                             'Remove existing variant criteria by removing the assignment of each library variable
-                            For Each ThisVariable_Assignment As Integer In dialogForm.LibraryVariablesList.Keys
-                                Logs.WriteLogDebug(3, "            " & ThisVariable_Assignment)
-                                variableService.RemoveAssignment(ThisVariable_Assignment, ThisObject.ObjectId)
+                            For Each ThisVariableID As Integer In dialogForm.LibraryVariablesList.Keys
+                                Logs.WriteLogDebug(3, "            " & ThisVariableID)
+                                variableService.RemoveAssignment(ThisVariableID, ThisObject.ObjectId)
                             Next
                         ElseIf PrimaryObjectID < 0 Then
                             Logs.WriteLogDebug(1, "    Updating criteria on Parimary Objects is not supported.")
@@ -728,7 +728,7 @@ Public Class aitextrap_variants
 
         Else
 
-            Dim PrimaryExportObject As ObjectBrief
+            Dim InsertTopicObject As ObjectBrief
             Dim ThisTopicID As Integer = CInt(TopicIDText)
 
             If ThisTopicID <= 0 Then
@@ -742,20 +742,20 @@ Public Class aitextrap_variants
                 GetTopic = False
 
             Else
-                PrimaryExportObject = objectService.GetObjectBrief(ThisTopicID)
+                InsertTopicObject = objectService.GetObjectBrief(ThisTopicID)
                 ' Only topic objects (type 2) can be inserted. Any other type fails the check.
-                If PrimaryExportObject.ObjectType <> 2 Then
+                If InsertTopicObject.ObjectType <> 2 Then
 
-                    Logs.WriteLogDebug(1, "ERROR: Object specified to insert at beginning of new topic variants is not a topic object. " & PrimaryExportObject.ObjectId & " is a " & CStr(PrimaryExportObject.ObjectType))
+                    Logs.WriteLogDebug(1, "ERROR: Object specified to insert at beginning of new topic variants is not a topic object. " & InsertTopicObject.ObjectId & " is a " & CStr(InsertTopicObject.ObjectType))
                     GetTopic = False
                 Else
-                    InsertTopic = topicService.Get(PrimaryExportObject.ObjectId)
+                    InsertTopic = topicService.Get(InsertTopicObject.ObjectId)
 
-                    Logs.WriteLogDebug(2, "Inserting Topic into each created topic variant: " & PrimaryExportObject.Description & " (" & CStr(PrimaryExportObject.ObjectId) & ")")
+                    Logs.WriteLogDebug(2, "Inserting Topic into each created topic variant: " & InsertTopicObject.Description & " (" & CStr(InsertTopicObject.ObjectId) & ")")
 
-                    If Topics.GetTopicXML(topicService.GetTopicTextXml(PrimaryExportObject.ObjectId), InsertTopicXML) = False Then
+                    If Topics.GetTopicXML(topicService.GetTopicTextXml(InsertTopicObject.ObjectId), InsertTopicXML) = False Then
 
-                        Logs.WriteLogDebug(1, "ERROR: Could not get topic XML for object specified to insert at beginning of new topic variants: " & PrimaryExportObject.ObjectId & " is a " & CStr(PrimaryExportObject.ObjectType))
+                        Logs.WriteLogDebug(1, "ERROR: Could not get topic XML for object specified to insert at beginning of new topic variants: " & InsertTopicObject.ObjectId & " is a " & CStr(InsertTopicObject.ObjectType))
                         GetTopic = False
                     End If
 
@@ -770,7 +770,7 @@ Public Class aitextrap_variants
 
     Private Function InsertTopicIntoVariant(ByRef topicService As Services.Topic, ByRef ContainerTopicObject As ObjectBrief, ByRef TopicToInsert As Dto.Topic, ByRef TopicToInsertXML As String, ByRef EmbedTopic As Boolean, ByRef ParaStyle As Integer) As Boolean
 
-        Dim TopicText1 As String = ""
+        Dim ContainerTopicXML As String = ""
         InsertTopicIntoVariant = True
 
         'Get the topic XML
@@ -779,9 +779,9 @@ Public Class aitextrap_variants
         Try
 
             ' Without the container's text the save would overwrite it, so the variant is left as it is.
-            If Not Topics.GetTopicXML(topicService.GetTopicTextXml(ContainerTopicObject.ObjectId), TopicText1) Then Return False
+            If Not Topics.GetTopicXML(topicService.GetTopicTextXml(ContainerTopicObject.ObjectId), ContainerTopicXML) Then Return False
 
-            Logs.WriteLogDebug(3, "Container Topic XML: " & TopicText1)
+            Logs.WriteLogDebug(3, "Container Topic XML: " & ContainerTopicXML)
 
             ' Embedding puts a tref to the topic at the start of the text. Otherwise the inserted
             ' topic's own XML is placed before the container's text.
@@ -791,17 +791,17 @@ Public Class aitextrap_variants
                     ' With a style chosen, a new paragraph of that style holding only the tref is
                     ' prepended. For example, style 7 and topic 123 give <p id="7"><tref id="123"
                     ' /></p> followed by the existing text.
-                    xmlText = "<Text><p id=" & Chr(34) & CStr(ParaStyle) & Chr(34) & "><tref id=" & Chr(34) & TopicToInsert.ObjectId & Chr(34) & " /></p>" & TopicText1 & "</Text>"
+                    xmlText = "<Text><p id=" & Chr(34) & CStr(ParaStyle) & Chr(34) & "><tref id=" & Chr(34) & TopicToInsert.ObjectId & Chr(34) & " /></p>" & ContainerTopicXML & "</Text>"
                 Else
                     ' Captures the first paragraph's style ID and everything after that
                     ' paragraph's opening tag, so the tref lands before its existing content.
                     Dim Pattern As String = "<p id=" & Chr(34) & "(.*?)" & Chr(34) & ">(.*)"
-                    Dim MyMatch As Match = Regex.Match(TopicText1, Pattern)
+                    Dim MyMatch As Match = Regex.Match(ContainerTopicXML, Pattern)
                     xmlText = "<Text><p id=" & Chr(34) & MyMatch.Groups(1).Value & Chr(34) & "><tref id=" & Chr(34) & TopicToInsert.ObjectId & Chr(34) & " />" & MyMatch.Groups(2).Value & "</Text>"
                 End If
             Else
                 'Prepare text to insert (new paragraph)
-                xmlText = "<Text>" & TopicToInsertXML & TopicText1 & "</Text>"
+                xmlText = "<Text>" & TopicToInsertXML & ContainerTopicXML & "</Text>"
             End If
 
             Logs.WriteLogDebug(3, "Updated XML: " & xmlText)

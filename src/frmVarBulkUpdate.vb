@@ -104,13 +104,13 @@ Public Class frmVarBulkUpdate
     Private Sub cmbCriteria_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmbCriteria.SelectedIndexChanged
         Dim VariableID As Integer = cmbCriteria.SelectedItem.key
         If LibraryVariables.ContainsKey(VariableID) Then
-            Dim TempVar As AuthorIT.API.Dto.Variable = LibraryVariables.Item(VariableID)
+            Dim currVariable As AuthorIT.API.Dto.Variable = LibraryVariables.Item(VariableID)
 
             ' The shared list is refilled on each criteria change. Values are trimmed, so added
             ' actions store and compare trimmed text.
             ListOfValues.Clear()
-            For i As Integer = 0 To TempVar.ListOfValues.Count - 1
-                ListOfValues.Add(Trim(TempVar.ListOfValues(i)))
+            For i As Integer = 0 To currVariable.ListOfValues.Count - 1
+                ListOfValues.Add(Trim(currVariable.ListOfValues(i)))
             Next
             With cmbCriteriaValue
                 Dim myBindingSource As New BindingSource
