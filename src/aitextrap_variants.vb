@@ -135,7 +135,7 @@ Public Class aitextrap_variants
             Dim releaseStateService = AitContext.GetServiceInstance(Of Services.ReleaseState)()
             Dim styleService = AitContext.GetServiceInstance(Of Style)()
 
-            Dim ThisReleaseState As New Dto.ReleaseState
+            Dim ThisReleaseState As Dto.ReleaseState
 
             ProgressForm = New frmProgress
 
@@ -185,8 +185,6 @@ Public Class aitextrap_variants
             VariablesAndVariants.GetLibraryVariantVariables(variableService, dialogForm.LibraryVariables, dialogForm.LibraryVariablesList, dialogForm.LibraryVariablesExlFileObjectsList)
 
             'Get library styles
-            dialogForm.FormParaStyles = New Dictionary(Of Integer, String)
-            dialogForm.FormCharStyles = New Dictionary(Of Integer, String)
             ' Styles are cached in instance fields for the life of the plug-in. The "(none)" entry
             ' at key 0 is added first, so the cache is never re-read after the first run.
             If ParaStyles.Count <= 0 Then
@@ -229,7 +227,6 @@ Public Class aitextrap_variants
                     Logs.WriteLogDebug(1, "Creating variants for selected objects using the following settings...")
 
                     'Get Variant actions
-                    VariantActions = New Dictionary(Of String, VariantAction)
                     VariantActions = dialogForm.FormVariantActions
 
                     VariantCriteria = New List(Of VariableAssignment)
@@ -521,7 +518,6 @@ Public Class aitextrap_variants
             If dialogForm.ShowDialog() = vbOK Then
 
                 'Get Variant actions
-                VariantActions = New Dictionary(Of String, VariantAction)
                 VariantActions = dialogForm.FormVariantActions
 
                 Logs.WriteLogDebug(1, "Performing the following Variant actions:")
@@ -566,7 +562,6 @@ Public Class aitextrap_variants
                     End If
 
                     'Get existing object criteria
-                    ObjectsCriteria = New List(Of VariableAssignment)
                     ObjectsCriteria = variableService.GetVariantCriteria(ThisObject.ObjectId)
 
                     'Log in dictionary
@@ -691,8 +686,6 @@ Public Class aitextrap_variants
             Logs.ShowFinishDialog("")
 
             ProgressForm.Refresh()
-            ProgressForm.btnClose.Enabled = True
-
             ProgressForm.btnClose.Enabled = True
 
         Catch Exp As Exception
@@ -904,7 +897,7 @@ Public Class aitextrap_variants
         Dim AddValueClean As String = Trim(Replace(AddValue, Chr(160), ""))
 
         If Trim(ExistingValue) = "" Then
-            AddToAssignmentString = Trim(AddValueClean)
+            AddToAssignmentString = AddValueClean
         Else
 
             'Format of AssignmentString is |value1|value2...|
@@ -915,9 +908,7 @@ Public Class aitextrap_variants
             End If
             ' The duplicate test ignores case, so adding "a" to "|A|" leaves the string unchanged.
             If InStr(AddToAssignmentString, "|" & AddValueClean & "|", CompareMethod.Text) <= 0 Then
-                AddToAssignmentString = AddToAssignmentString & Trim(AddValueClean) & "|"
-            Else
-                AddToAssignmentString = AddToAssignmentString
+                AddToAssignmentString = AddToAssignmentString & AddValueClean & "|"
             End If
         End If
 

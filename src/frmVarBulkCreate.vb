@@ -181,7 +181,7 @@ Public Class frmVarBulkCreate
 
     End Sub
     Private Sub btnAddAction_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAddAction.Click
-        Dim lsvItem As System.Windows.Forms.ListViewItem = New ListViewItem
+        Dim lsvItem As System.Windows.Forms.ListViewItem
         Dim intVarID As Integer
         Dim strAction As String
         Dim strCriteriaValue As String

@@ -70,9 +70,7 @@ Public Class frmVarBulkUpdate
     End Sub
 
     Private Function ValidateForm() As Boolean
-        Dim blnReturnvalue As Boolean = True
-
-        Return blnReturnvalue
+        Return True
     End Function
 
 
@@ -133,7 +131,6 @@ Public Class frmVarBulkUpdate
 
 
     Private Sub btnAddAction_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnAddAction.Click
-        Dim ActionDetails As New ListViewItem
         Dim Action As VariantAction
         Dim VariantID As Integer
         Dim CriteriaValue As String
